@@ -32,11 +32,15 @@ Public Class Frm_parent
 
     Private Sub ConnectToServerToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ConnectToServerToolStripMenuItem.Click
         ' This is the default instance, so it is the same sign-in window that opens at start-up.
+        ' Under Mono a form made an MDI child only in its own Load fails when it closes, so the
+        ' parent is set before Show.
+        frm_Login.MdiParent = Me
         frm_Login.Show()
     End Sub
 
     Private Sub Frm_parent_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Show returns at once, so loading carries on while the sign-in window is open.
+        frm_Login.MdiParent = Me
         frm_Login.Show()
     End Sub
 

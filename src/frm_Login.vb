@@ -37,6 +37,7 @@ Public Class frm_Login
             mySQLconn.Close()
             Dim Frm_emfac_hd As Frm_emfac_hd
             Frm_emfac_hd = New Frm_emfac_hd
+            Frm_emfac_hd.MdiParent = Frm_parent
             Frm_emfac_hd.Show()
             Me.Close()
             Frm_parent.ConnectToServerToolStripMenuItem.Enabled = False
