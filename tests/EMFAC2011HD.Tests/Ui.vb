@@ -1,0 +1,111 @@
+Imports System.Reflection
+Imports MySql.Data.MySqlClient
+
+''' <summary>
+''' Drives the program as a user does. A timer answers each message box and folder dialog while
+''' its modal loop runs (every box is answered, so none is left open), and WaitFor pumps the
+''' message loop until a background worker is done. Uses the README's sign-in values.
+''' </summary>
+Public Module Ui
+    Public Const Server As String = "localhost"
+    Public Const User As String = "hduser"
+    Public Const Password As String = "hdpass"
+
+    ' The text of every message box shown, in order.
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly answers As New List(Of String())
+    Private ReadOnly handled As New List(Of Form)
+    Private folderDialog As FolderBrowserDialog
+    Private folderPath As String
+    Private WithEvents ticker As New Timer With {.Interval = 50, .Enabled = True}
+
+    ''' <summary>The next message box whose text contains part is answered with button.</summary>
+    Public Sub Answer(part As String, button As String)
+        answers.Add({part, button})
+    End Sub
+
+    ''' <summary>The next time dialog shows, path is chosen and OK pressed.</summary>
+    Public Sub AnswerFolder(dialog As FolderBrowserDialog, path As String)
+        folderDialog = dialog
+        folderPath = path
+    End Sub
+
+    Private Sub ticker_Tick(sender As Object, e As EventArgs) Handles ticker.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name <> "MessageBoxForm" OrElse handled.Contains(f) Then Continue For
+            Dim buttons = f.Controls.OfType(Of Button)().ToList()
+            If buttons.Count = 0 Then Continue For
+            Dim text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+            Messages.Add(text)
+            handled.Add(f)
+            Dim rule = answers.FirstOrDefault(Function(a) text.Contains(a(0)))
+            Dim choice = If(rule Is Nothing, "", rule(1))
+            If rule IsNot Nothing Then answers.Remove(rule)
+            ' Unexpected boxes are closed with their safest button.
+            For Each name In {choice, "OK", "No", "Cancel"}
+                Dim b = buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = name)
+                If b IsNot Nothing Then b.PerformClick() : Exit For
+            Next
+        Next
+        If folderDialog IsNot Nothing Then
+            Dim form = CType(GetType(CommonDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(folderDialog), Form)
+            If form IsNot Nothing AndAlso form.Visible Then
+                Dim ok = CType(GetType(FolderBrowserDialog).GetField("okButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(folderDialog), Button)
+                folderDialog.SelectedPath = folderPath
+                folderDialog = Nothing
+                ok.PerformClick()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>Pumps the message loop until condition holds; fails after the timeout.</summary>
+    Public Sub WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 300)
+        Dim limit = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > limit Then Assert.Fail("Timed out. Messages: " & String.Join(" | ", Messages))
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>The main window, shown as at start-up; its Load opens the sign-in window.</summary>
+    Public Function Parent() As Frm_parent
+        Dim p = EMFAC2011_HD.My.MyProject.Forms.Frm_parent
+        If Not p.Visible Then p.Show()
+        Application.DoEvents()
+        Return p
+    End Function
+
+    ''' <summary>Signs in through frm_Login and returns the main form it opens.</summary>
+    Public Function SignIn(Optional pwd As String = Password, Optional save As Boolean = False) As Frm_emfac_hd
+        For Each f In Parent().MdiChildren
+            If TypeOf f Is Frm_emfac_hd Then f.Close()
+        Next
+        Application.DoEvents()
+        ' File > Start, as a user opens the sign-in window again.
+        Parent().ConnectToServerToolStripMenuItem.PerformClick()
+        Application.DoEvents()
+        Dim login = EMFAC2011_HD.My.MyProject.Forms.frm_Login
+        login.Txt_server_name.Text = Server
+        login.Txt_user_name.Text = User
+        login.txt_password.Text = pwd
+        login.Cbox_login_save.Checked = save
+        login.btn_login.PerformClick()
+        Application.DoEvents()
+        Return Parent().MdiChildren.OfType(Of Frm_emfac_hd)().FirstOrDefault()
+    End Function
+
+    ''' <summary>Runs a query on the server with the README's account and returns its rows.</summary>
+    Public Function Query(sql As String, ParamArray values() As Object) As DataTable
+        Using conn As New MySqlConnection("server=" & Server & ";user id=" & User & ";password=" & Password & ";database=hd_inputs")
+            Dim cmd As New MySqlCommand(sql, conn)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Dim table As New DataTable
+            conn.Open()
+            table.Load(cmd.ExecuteReader())
+            Return table
+        End Using
+    End Function
+End Module
