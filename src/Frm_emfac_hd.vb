@@ -266,7 +266,12 @@ Public Class Frm_emfac_hd
             args.gaindex_count = gai_count
             args.C_Year_count = CY_count
 
-
+            ' The allocation worker builds the table that the running steps read, and both
+            ' workers share one connection, so the run starts once the allocation is done.
+            Do While bw_vmt_ab2gai.IsBusy
+                Application.DoEvents()
+                System.Threading.Thread.Sleep(50)
+            Loop
             bw_running_er.RunWorkerAsync(args)
 
 
