@@ -14,7 +14,7 @@ Public Module Ui
     ' The text of every message box shown, in order.
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly answers As New List(Of String())
-    Private ReadOnly handled As New List(Of Form)
+    Private ReadOnly choices As New Dictionary(Of Form, String)
     Private folderDialog As FolderBrowserDialog
     Private folderPath As String
     Private WithEvents ticker As New Timer With {.Interval = 50, .Enabled = True}
@@ -32,19 +32,24 @@ Public Module Ui
 
     Private Sub ticker_Tick(sender As Object, e As EventArgs) Handles ticker.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name <> "MessageBoxForm" OrElse handled.Contains(f) Then Continue For
+            If f.GetType().Name <> "MessageBoxForm" Then Continue For
             Dim buttons = f.Controls.OfType(Of Button)().ToList()
             If buttons.Count = 0 Then Continue For
-            Dim text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-            Messages.Add(text)
-            handled.Add(f)
-            Dim rule = answers.FirstOrDefault(Function(a) text.Contains(a(0)))
-            Dim choice = If(rule Is Nothing, "", rule(1))
-            If rule IsNot Nothing Then answers.Remove(rule)
-            ' Unexpected boxes are closed with their safest button.
-            For Each name In {choice, "OK", "No", "Cancel"}
+            If Not choices.ContainsKey(f) Then
+                Dim text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                Messages.Add(text)
+                Dim rule = answers.FirstOrDefault(Function(a) text.Contains(a(0)))
+                If rule IsNot Nothing Then answers.Remove(rule)
+                choices(f) = If(rule Is Nothing, "", rule(1))
+            End If
+            ' Unexpected boxes are closed with their safest button. The click is tried again on
+            ' each tick, as it does nothing while a box opened later has the input.
+            For Each name In {choices(f), "OK", "No", "Cancel"}
                 Dim b = buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = name)
-                If b IsNot Nothing Then b.PerformClick() : Exit For
+                If b Is Nothing Then Continue For
+                ' A box shown by a background worker runs its loop on that worker's thread.
+                If b.InvokeRequired Then b.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick)) Else b.PerformClick()
+                Exit For
             Next
         Next
         If folderDialog IsNot Nothing Then
