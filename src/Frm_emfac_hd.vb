@@ -878,7 +878,7 @@ Public Class Frm_emfac_hd
         querystringhead = querystringhead & "'" & r_header.Rows(n_colum - 1).Item("COLUMN_NAME").ToString & "' "
         ' The quoted column names are UNIONed in front of the rows to give the CSV a header line.
         ' INTO OUTFILE writes the file on the host of the MySQL server, not on this machine.
-        sql = "SELECT " & querystringhead & " union select * INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',' FROM " & table & ";"
+        sql = "SELECT " & querystringhead & " union select * FROM " & table & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
         sql_db.MySQL_Docmd(sql)
         MsgBox("Table exported.")
 
@@ -1129,8 +1129,8 @@ Public Class Frm_emfac_hd
             End If
             ' The 20 header labels must match the column count of the output template table, or
             ' the UNION fails.
-            sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * INTO OUTFILE '" _
-                & outfile & "' FIELDS TERMINATED BY ',' FROM  " & database_outputs & "." & byspdtablename & " where gai = " & gai & " and Calyr = " & CY & ";"
+            sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * FROM  " _
+                & database_outputs & "." & byspdtablename & " where gai = " & gai & " and Calyr = " & CY & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
             sql_db.MySQL_Docmd(sql)
 
             outfile = "emfac_hd_output_gai_" & gai.ToString & "_cy_" & CY.ToString & "_summary.csv"
@@ -1149,8 +1149,8 @@ Public Class Frm_emfac_hd
                     Exit Sub
                 End If
             End If
-            sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * INTO OUTFILE '" _
-                & outfile & "' FIELDS TERMINATED BY ',' FROM  " & database_outputs & "." & summarytable_name & " where gai = " & gai & " and Calyr = " & CY & ";"
+            sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * FROM  " _
+                & database_outputs & "." & summarytable_name & " where gai = " & gai & " and Calyr = " & CY & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
             sql_db.MySQL_Docmd(sql)
 
             ' CalyrCount is zero-based here. Example: with 4 years, the report after the second

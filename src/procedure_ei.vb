@@ -699,8 +699,8 @@ Public Class procedure_ei
                 ' columns of ei_running_by_spd in number.
                 sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', " _
                                   & "'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', " _
-                                  & "'SOx', 'Fuel_DSL' UNION SELECT * INTO OUTFILE '" & save_sql & "' " _
-                                  & "FIELDS TERMINATED BY ',' FROM " & ei_running_by_spd & ";"
+                                  & "'SOx', 'Fuel_DSL' UNION SELECT * FROM " & ei_running_by_spd & " INTO OUTFILE '" & save_sql & "' " _
+                                  & "FIELDS TERMINATED BY ',';"
                 sql_gui2.MySQL_Docmd(sql) 'Execute
             End If
         End If
@@ -1443,8 +1443,8 @@ Public Class procedure_ei
             save_sql = Replace(save_sql, "'", "''")
             sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', " _
                               & "'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', " _
-                              & "'SOx', 'Fuel_DSL' UNION SELECT * INTO OUTFILE '" & save_sql & "' " _
-                              & "FIELDS TERMINATED BY ',' FROM " & database_outputs & "." & ei_out_sum_export & ";"
+                              & "'SOx', 'Fuel_DSL' UNION SELECT * FROM " & database_outputs & "." & ei_out_sum_export & " INTO OUTFILE '" & save_sql & "' " _
+                              & "FIELDS TERMINATED BY ',';"
             sql_db.MySQL_Docmd(sql) 'Execute
         End If
     End Sub
