@@ -741,6 +741,7 @@ Public Class Frm_emfac_hd
             sql = "SELECT * FROM " & table & " Limit " & starting_record & ", " & number_records & ";"
             Frm_datagrid.DataGridView.DataSource = sql_db.function_sql(sql).Tables(0).DefaultView
             Frm_datagrid.Text = table
+            Frm_datagrid.MdiParent = Frm_parent
             Frm_datagrid.Show()
 
 
@@ -788,6 +789,7 @@ Public Class Frm_emfac_hd
         Frm_datagrid.DataGridView.DataSource = Nothing
         sql = "SELECT * FROM " & table & " Limit " & starting_record & ", " & number_records & ";"
         Frm_datagrid.DataGridView.DataSource = sql_db.function_sql(sql).Tables(0).DefaultView
+        Frm_datagrid.MdiParent = Frm_parent
         Frm_datagrid.Show()
         ' Example: 250 records at 100 per page; after click 2, 3*100 = 300 >= 250, so the last
         ' page is shown and Next is disabled.
