@@ -731,7 +731,7 @@ CREATE TABLE emfac_hd_ei_output_template (
 
 -- The tables the Input Data tab lists; it reads the name from the second column.
 CREATE TABLE input_table_list (
-  id INT,
+  id INT PRIMARY KEY,
   table_name VARCHAR(45)
 );
 
@@ -765,3 +765,69 @@ INSERT INTO input_table_list (id, table_name) VALUES
 (27, 'idle_aps_emission_rates'),
 (28, 'emission_rates_brakewear'),
 (29, 'emission_rates_tirewear');
+
+
+-- Notes on the input tables, read by procedure_gui.Table_description.
+CREATE TABLE mysql_tables (
+  Table_name VARCHAR(45),
+  Table_description VARCHAR(255),
+  sources VARCHAR(255),
+  memo VARCHAR(255)
+);
+
+INSERT INTO mysql_tables (Table_name, Table_description, sources, memo) VALUES
+('geographic_regions', 'Regions with their area name and fuel area', 'Sample data', ''),
+('speed_bin', 'Speed bins, their speed regime and mid-point speed', 'Sample data', 'Speed in mph'),
+('temperature', 'Hourly temperature by region and month', 'Sample data', 'Month 13 is summer, 14 winter');
+
+
+-- A regional summary that procedure_ei.ei_sum_export_postprocess totals into
+-- emfac_hd_ei_summary_output (no column list there, so its 19 columns keep this order).
+CREATE TABLE emfac_hd_ei_summary (
+  Process VARCHAR(45),
+  Area VARCHAR(45),
+  GAI INT,
+  CalYr INT,
+  Season VARCHAR(45),
+  Veh VARCHAR(45),
+  Fuel VARCHAR(45),
+  MdlYr VARCHAR(45),
+  pop_ca DOUBLE,
+  vmt DOUBLE,
+  NOx DOUBLE,
+  PM10 DOUBLE,
+  PM2_5 DOUBLE,
+  TOG DOUBLE,
+  ROG DOUBLE,
+  CO DOUBLE,
+  CO2 DOUBLE,
+  SOx DOUBLE
+);
+
+INSERT INTO emfac_hd_ei_summary (Process, Area, GAI, CalYr, Season, Veh, Fuel, MdlYr, pop_ca, vmt, NOx, PM10, PM2_5, TOG, ROG, CO, CO2, SOx) VALUES
+('RUNEX', 'Alpha', 1, 2010, 'a', 'T6_instate', 'DSL', '2005', 330.0, 16500.0, 0.1, 0.002, 0.0018, 0.006, 0.005, 0.02, 18.0, 0.0002),
+('RUNEX', 'Alpha', 1, 2010, 'a', 'T6_instate', 'DSL', '2005', 330.0, 16500.0, 0.1, 0.002, 0.0018, 0.006, 0.005, 0.02, 18.0, 0.0002),
+('IDLEX', 'Alpha', 1, 2010, 'a', 'T6_instate', 'DSL', '2005', 660.0, 0.0, 0.03, 0.0005, 0.0005, 0.002, 0.002, 0.01, 3.2, 3e-05),
+('RUNEX', 'Bravo', 7, 2010, 'a', 'T6_instate', 'DSL', '2005', 2200.0, 110000.0, 0.6, 0.01, 0.009, 0.03, 0.03, 0.1, 110.0, 0.001);
+
+CREATE TABLE emfac_hd_ei_summary_output (
+  Process VARCHAR(45),
+  Area VARCHAR(45),
+  GAI INT,
+  CalYr INT,
+  Season VARCHAR(45),
+  Veh VARCHAR(45),
+  Fuel VARCHAR(45),
+  MdlYr VARCHAR(45),
+  Speed_bin VARCHAR(45),
+  pop_ca DOUBLE,
+  vmt DOUBLE,
+  NOx DOUBLE,
+  PM10 DOUBLE,
+  PM2_5 DOUBLE,
+  TOG DOUBLE,
+  ROG DOUBLE,
+  CO DOUBLE,
+  CO2 DOUBLE,
+  SOx DOUBLE
+);
