@@ -39,23 +39,14 @@ Public Class CsvTests
     ' Runs region 1, 2005, annual, saved both to the folder (by speed too) and on the server.
     Private Shared Function RunToFolder(folder As String) As Frm_emfac_hd
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_run_model
-        Application.DoEvents()
-        main.LBox_gai.ClearSelected()
-        main.LBox_gai.SetSelected(0, True)
-        main.LBox_CY.ClearSelected()
-        main.LBox_CY.SetSelected(main.LBox_CY.Items.IndexOf("2005"), True)
+        Choose(main, {1}, {2005})
         main.CKbox_annual.Checked = False
         main.CKbox_annual.Checked = True
         main.CKbox_spd.Checked = True
         Answer("Outputs can only be saved to local folder", "Yes")
         AnswerFolder(main.FBD_folder_save, folder)
         main.Ckbox_save2folder.Checked = True
-        Answer("Results of previous runs", "Yes")
-        main.CKbox_save2server.Checked = True
-        Answer("Please consider", "Yes")
-        main.btn_run.PerformClick()
-        WaitFor(Function() Not main.bw_vmt_ab2gai.IsBusy AndAlso Not main.bw_running_er.IsBusy AndAlso main.Tab_emfac_hd.Enabled)
+        RunToServer(main)
         main.Ckbox_save2folder.Checked = False
         Return main
     End Function
@@ -74,7 +65,6 @@ Public Class CsvTests
     Public Sub OutputTabExportsTheChosenRegionAndYears()
         Dim main = RunToFolder(NewFolder())
         main.Tab_emfac_hd.SelectedTab = main.Tab_output
-        main.Tab_output.Focus()
         Application.DoEvents()
         main.LBox_gai_output.SelectedIndex = main.LBox_gai_output.Items.IndexOf("1, Alpha")
         main.LBox_CY_output.SelectedIndex = 0

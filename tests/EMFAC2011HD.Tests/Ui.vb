@@ -100,6 +100,40 @@ Public Module Ui
         Return Parent().MdiChildren.OfType(Of Frm_emfac_hd)().FirstOrDefault()
     End Function
 
+    ' Picks regions and calendar years in the lists as a user does.
+    Public Sub Choose(main As Frm_emfac_hd, gais As Integer(), years As Integer())
+        main.Tab_emfac_hd.SelectedTab = main.Tab_run_model
+        Application.DoEvents()
+        main.LBox_gai.ClearSelected()
+        For i = 0 To main.LBox_gai.Items.Count - 1
+            If gais.Contains(CInt(main.LBox_gai.GetItemText(main.LBox_gai.Items(i)).Split(","c)(0))) Then main.LBox_gai.SetSelected(i, True)
+        Next
+        main.LBox_CY.ClearSelected()
+        For Each y In years
+            main.LBox_CY.SetSelected(main.LBox_CY.Items.IndexOf(CStr(y)), True)
+        Next
+    End Sub
+
+    ' Sets the Season boxes. Each box is clicked twice, so its handler runs even when the box
+    ' already shows the wanted state (a new main form does not reset the season fragments).
+    Public Sub Seasons(main As Frm_emfac_hd, wanted As String)
+        For Each box In {main.CKbox_annual, main.CKBox_summer, main.CKBox_winter}
+            box.Checked = Not wanted.Contains(box.Text.ToLower()(0))
+            box.Checked = wanted.Contains(box.Text.ToLower()(0))
+        Next
+    End Sub
+
+    ' Ticks "Save outputs on MySQL server", presses Run, answers its prompts and waits for the
+    ' workers.
+    Public Sub RunToServer(main As Frm_emfac_hd)
+        Answer("Results of previous runs", "Yes")
+        main.CKbox_save2server.Checked = True
+        Answer("Allocating", "OK")
+        Answer("Please consider", "Yes")
+        main.btn_run.PerformClick()
+        WaitFor(Function() Not main.bw_vmt_ab2gai.IsBusy AndAlso Not main.bw_running_er.IsBusy AndAlso main.Tab_emfac_hd.Enabled)
+    End Sub
+
     ''' <summary>Runs a query on the server with the README's account and returns its rows.</summary>
     Public Function Query(sql As String, ParamArray values() As Object) As DataTable
         Using conn As New MySqlConnection("server=" & Server & ";user id=" & User & ";password=" & Password & ";database=hd_inputs")

@@ -1,0 +1,45 @@
+Imports System.IO
+
+''' <summary>
+''' The database and file helpers of procedure_gui that the jobs rest on: the existence checks
+''' and the two CSV writers.
+''' </summary>
+Public Class ProcedureGuiTests
+
+    <Test>
+    Public Sub ExistenceChecksAnswerFromTheInputSchema()
+        SignIn()
+        Dim gui As New procedure_gui
+        Assert.That(gui.component_exist("SELECT * FROM speed_bin"))
+        Assert.That(gui.component_exist("SELECT * FROM speed_bin WHERE FALSE"), [Is].False)
+        Assert.That(gui.Table_exist("speed_bin"))
+        Assert.That(gui.Table_exist("no_such_table"), [Is].False)
+        Assert.That(gui.Column_exist("speed_bin", "Speed_bin_mp"))
+        Assert.That(gui.Column_exist("speed_bin", "pm_control"), [Is].False)
+        Assert.That(gui.index_exist("input_table_list", "PRIMARY"))
+        Assert.That(gui.index_exist("input_table_list", "table_name"), [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub CsvWritersWriteTheHeaderAndEachRowOfTheGrid()
+        Dim main = SignIn()
+        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
+        Application.DoEvents()
+        main.CB_table_list.SelectedItem = "speed_bin"
+        Dim grid = EMFAC2011_HD.My.MyProject.Forms.Frm_datagrid.DataGridView
+        Dim expected = {"""Speed_Bin"",""Speed"",""Speed_bin_mp"",", """1"",""LOW"",""5"",", """2"",""LOW"",""15"",", """3"",""HIGH"",""55"","}
+        Dim gui As New procedure_gui
+        Dim file = Path.GetTempFileName()
+        gui.export2csv(file, grid)
+        Assert.That(IO.File.ReadAllLines(file), [Is].EqualTo(expected))
+
+        Dim worker As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
+        Dim progress As New List(Of Integer)
+        AddHandler worker.ProgressChanged, Sub(s, e) progress.Add(e.ProgressPercentage)
+        gui.ExportToCSV_bw(file, grid, worker, Nothing)
+        WaitFor(Function() progress.Count = 3)
+        Assert.That(IO.File.ReadAllLines(file), [Is].EqualTo(expected))
+        Assert.That(progress, [Is].EqualTo({0, 50, 100}))
+        IO.File.Delete(file)
+    End Sub
+End Class
