@@ -84,9 +84,7 @@ Public Class CsvTests
     <Test>
     Public Sub ExportFullTableWritesTheInputTableWithItsHeader()
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
-        Application.DoEvents()
-        main.CB_table_list.SelectedItem = "speed_bin"
+        ChooseTable(main, "speed_bin")
         Dim folder = NewFolder()
         Messages.Clear()
         Answer("Do you want to export selected table?", "Yes")

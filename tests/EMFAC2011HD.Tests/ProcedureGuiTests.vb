@@ -23,9 +23,7 @@ Public Class ProcedureGuiTests
     <Test>
     Public Sub CsvWritersWriteTheHeaderAndEachRowOfTheGrid()
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
-        Application.DoEvents()
-        main.CB_table_list.SelectedItem = "speed_bin"
+        ChooseTable(main, "speed_bin")
         Dim grid = EMFAC2011_HD.My.MyProject.Forms.Frm_datagrid.DataGridView
         Dim expected = {"""Speed_Bin"",""Speed"",""Speed_bin_mp"",", """1"",""LOW"",""5"",", """2"",""LOW"",""15"",", """3"",""HIGH"",""55"","}
         Dim gui As New procedure_gui

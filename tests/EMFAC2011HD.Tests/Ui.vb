@@ -114,6 +114,13 @@ Public Module Ui
         Next
     End Sub
 
+    ' Chooses an input table in the Input Data tab, which opens it in the Data Viewer.
+    Public Sub ChooseTable(main As Frm_emfac_hd, table As String)
+        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
+        Application.DoEvents()
+        main.CB_table_list.SelectedItem = table
+    End Sub
+
     ' Sets the Season boxes. Each box is clicked twice, so its handler runs even when the box
     ' already shows the wanted state (a new main form does not reset the season fragments).
     Public Sub Seasons(main As Frm_emfac_hd, wanted As String)

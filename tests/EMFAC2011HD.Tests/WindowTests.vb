@@ -14,12 +14,10 @@ Public Class WindowTests
     <Test>
     Public Sub DataViewerShowsTheChosenTablePageByPage()
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
-        Application.DoEvents()
         main.CB_records_limit.Text = "10"
         main.CK_table_records.Checked = True
         Messages.Clear()
-        main.CB_table_list.SelectedItem = "temperature"
+        ChooseTable(main, "temperature")
         Assert.That(Viewer().Visible AndAlso Viewer().MdiParent Is Parent())
         Assert.That(Viewer().Text, [Is].EqualTo("temperature"))
         Assert.That(Viewer().DataGridView.RowCount, [Is].EqualTo(10))
@@ -40,9 +38,7 @@ Public Class WindowTests
     <Test>
     Public Sub CopyPutsTheSelectedCellsWithHeadersOnTheClipboard()
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
-        Application.DoEvents()
-        main.CB_table_list.SelectedItem = "speed_bin"
+        ChooseTable(main, "speed_bin")
         Viewer().DataGridView.SelectAll()
         Viewer().DataGrid_menu_item_copy.PerformClick()
         Assert.That(Clipboard.GetText(), Does.Contain("Speed_Bin" & vbTab & "Speed" & vbTab & "Speed_bin_mp").And.Contain("3" & vbTab & "HIGH" & vbTab & "55"))
@@ -70,9 +66,7 @@ Public Class WindowTests
     <Test>
     Public Sub WindowsMenuArrangesAndClosesTheOpenWindows()
         Dim main = SignIn()
-        main.Tab_emfac_hd.SelectedTab = main.Tab_input_data
-        Application.DoEvents()
-        main.CB_table_list.SelectedItem = "speed_bin"
+        ChooseTable(main, "speed_bin")
         Dim p = Parent()
         p.TileVerticalToolStripMenuItem.PerformClick()
         Application.DoEvents()
