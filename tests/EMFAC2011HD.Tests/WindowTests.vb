@@ -77,6 +77,18 @@ Public Class WindowTests
         p.CascadeToolStripMenuItem.PerformClick()
         Application.DoEvents()
         Assert.That(main.Left <> Viewer().Left AndAlso main.Top <> Viewer().Top)
+        ' Minimised windows become icons; one dragged away goes back to its place. Under Mono
+        ' Bounds keeps the normal bounds, so the icon is found where X shows it.
+        main.WindowState = FormWindowState.Minimized
+        Viewer().WindowState = FormWindowState.Minimized
+        Application.DoEvents()
+        Dim icon = Viewer().PointToScreen(Drawing.Point.Empty)
+        Viewer().Location = New Drawing.Point(100, 100)
+        Application.DoEvents()
+        Assert.That(Viewer().PointToScreen(Drawing.Point.Empty), [Is].Not.EqualTo(icon))
+        p.ArrangeIconsToolStripMenuItem.PerformClick()
+        Application.DoEvents()
+        Assert.That(Viewer().PointToScreen(Drawing.Point.Empty), [Is].EqualTo(icon))
         Viewer().Close()
         Application.DoEvents()
         Assert.That(p.MdiChildren, [Is].EqualTo({main}))
