@@ -64,7 +64,7 @@ Public Class procedure_gui
             Try
 
                 myCommand.Connection = mySQLconn
-                myCommand.CommandText = Globals.sql
+                myCommand.CommandText = query
                 ' Allows a statement up to 600 seconds before timing out.
                 myCommand.CommandTimeout = 600
                 myCommand.ExecuteNonQuery()
@@ -112,8 +112,8 @@ Public Class procedure_gui
         End Try
 
         ' A query that succeeds but matches nothing still gets its table from Fill, with zero
-        ' rows, so the result is False.
-        ResultCount = myDataSet.Tables(0).Rows.Count
+        ' rows, so the result is False. A failed query leaves no table, and the result is False too.
+        If myDataSet.Tables.Count > 0 Then ResultCount = myDataSet.Tables(0).Rows.Count
 
         If ResultCount > 0 Then
             Return True
@@ -160,7 +160,7 @@ Public Class procedure_gui
             End If
         End Try
 
-        ResultCount = myDataSet.Tables(0).Rows.Count
+        If myDataSet.Tables.Count > 0 Then ResultCount = myDataSet.Tables(0).Rows.Count
 
         If ResultCount > 0 Then
             Return True
@@ -203,7 +203,7 @@ Public Class procedure_gui
             End If
         End Try
 
-        ResultCount = myDataSet.Tables(0).Rows.Count
+        If myDataSet.Tables.Count > 0 Then ResultCount = myDataSet.Tables(0).Rows.Count
 
         If ResultCount > 0 Then
             Return True
@@ -246,7 +246,7 @@ Public Class procedure_gui
             End If
         End Try
 
-        ResultCount = myDataSet.Tables(0).Rows.Count
+        If myDataSet.Tables.Count > 0 Then ResultCount = myDataSet.Tables(0).Rows.Count
 
         If ResultCount > 0 Then
             Return True
@@ -543,44 +543,44 @@ Public Class procedure_gui
         Dim colValue As String
         ' File number 1 is fixed, and Output mode replaces any existing file.
         FileOpen(1, FILE_NAME, OpenMode.Output)
+        Try
+            ' Loop through the rows of the DataGrid.
+            Dim i As Integer
+            For i = 0 To DataGrid.RowCount - 1
+                ' The guard avoids dividing by zero for a one-row grid, which reports 100 at once.
+                If DataGrid.RowCount > 1 Then
+                    ' Percent of the last row index, truncated. With 5 rows, i = 0..4 gives 0, 25, 50,
+                    ' 75, 100.
+                    progressnumber = CInt(Int(i * 100 / (DataGrid.RowCount - 1)))
+                Else
+                    progressnumber = 100
+                End If
 
-        ' Loop through the rows of the DataGrid.
-        Dim i As Integer
-        For i = 0 To DataGrid.RowCount - 1
-            ' The guard avoids dividing by zero for a one-row grid, which reports 100 at once.
-            If DataGrid.RowCount > 1 Then
-                ' Percent of the last row index, truncated. With 5 rows, i = 0..4 gives 0, 25, 50,
-                ' 75, 100.
-                progressnumber = CInt(Int(i * 100 / (DataGrid.RowCount - 1)))
-            Else
-                progressnumber = 100
-            End If
+                worker.ReportProgress(progressnumber)
+                ' Loop through the columns of the DataGrid writing each value.
 
-            worker.ReportProgress(progressnumber)
-            ' Loop through the columns of the DataGrid writing each value.
+                If i = 0 Then
+                    For Each col As DataGridViewColumn In DataGrid.Columns
+                        colValue = col.HeaderText
+                        ' Write puts each string in quotes and separates values with commas. WriteLine
+                        ' ends the record.
+                        Write(1, colValue)
+                    Next
+                    WriteLine(1)
+                End If
 
-            If i = 0 Then
-                For Each col As DataGridViewColumn In DataGrid.Columns
-                    colValue = col.HeaderText
-                    ' Write puts each string in quotes and separates values with commas. WriteLine
-                    ' ends the record.
+                Dim j As Integer
+                For j = 0 To DataGrid.ColumnCount - 1
+                    colValue = DataGrid.Item(j, i).Value.ToString
                     Write(1, colValue)
-                Next
+                Next j
                 WriteLine(1)
-            End If
-
-            Dim j As Integer
-            For j = 0 To DataGrid.ColumnCount - 1
-                colValue = DataGrid.Item(j, i).Value.ToString
-                Write(1, colValue)
-            Next j
-            WriteLine(1)
-        Next i
-
-
-        ' With no arguments, FileClose closes every file opened through FileOpen, not only number
-        ' 1.
-        FileClose()
+            Next i
+        Finally
+            ' With no arguments, FileClose closes every file opened through FileOpen, not only number
+            ' 1.
+            FileClose()
+        End Try
 
     End Sub
 
@@ -593,28 +593,30 @@ Public Class procedure_gui
         Dim FILE_NAME As String = filename
         Dim colValue As String
         FileOpen(1, FILE_NAME, OpenMode.Output)
+        Try
+            ' Loop through the rows of the DataGrid.
+            Dim i As Integer
+            For i = 0 To DataGrid.RowCount - 1
+                ' Loop through the columns of the DataGrid writing each value.
+                If i = 0 Then
+                    For Each col As DataGridViewColumn In DataGrid.Columns
+                        colValue = col.HeaderText
+                        Write(1, colValue)
+                    Next
+                    WriteLine(1)
+                End If
 
-        ' Loop through the rows of the DataGrid.
-        Dim i As Integer
-        For i = 0 To DataGrid.RowCount - 1
-            ' Loop through the columns of the DataGrid writing each value.
-            If i = 0 Then
-                For Each col As DataGridViewColumn In DataGrid.Columns
-                    colValue = col.HeaderText
+
+                Dim j As Integer
+                For j = 0 To DataGrid.ColumnCount - 1
+                    colValue = DataGrid.Item(j, i).Value.ToString
                     Write(1, colValue)
-                Next
+                Next j
                 WriteLine(1)
-            End If
-
-
-            Dim j As Integer
-            For j = 0 To DataGrid.ColumnCount - 1
-                colValue = DataGrid.Item(j, i).Value.ToString
-                Write(1, colValue)
-            Next j
-            WriteLine(1)
-        Next i
-        FileClose()
+            Next i
+        Finally
+            FileClose()
+        End Try
 
     End Sub
     Sub releaseObject(ByVal obj As Object)
