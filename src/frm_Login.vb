@@ -1,4 +1,6 @@
 Imports MySql.Data.MySqlClient
+Imports System.Security.Cryptography
+Imports System.Text
 Public Class frm_Login
 
 
@@ -7,7 +9,8 @@ Public Class frm_Login
 
         If Cbox_login_save.Checked = True Then
 
-            My.Settings.passwordsave = txt_password.Text
+            ' The password is kept encrypted for the current user of this machine, not as plain text.
+            My.Settings.passwordsave = Convert.ToBase64String(ProtectedData.Protect(Encoding.UTF8.GetBytes(txt_password.Text), Nothing, DataProtectionScope.CurrentUser))
             My.Settings.servernamesave = Txt_server_name.Text
             My.Settings.usernamesave = Txt_user_name.Text
             My.Settings.loginsave = True
@@ -61,7 +64,13 @@ Public Class frm_Login
         Me.MdiParent = Frm_parent
         Me.StartPosition = FormStartPosition.CenterScreen
         '-----------------------------------------------------------------------
-        txt_password.Text = My.Settings.passwordsave
+        If My.Settings.passwordsave <> "" Then
+            Try
+                txt_password.Text = Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(My.Settings.passwordsave), Nothing, DataProtectionScope.CurrentUser))
+            Catch ex As Exception
+                ' A password that an earlier version saved as plain text is not filled in.
+            End Try
+        End If
         Txt_server_name.Text = My.Settings.servernamesave
         Txt_user_name.Text = My.Settings.usernamesave
         Cbox_login_save.Checked = My.Settings.loginsave

@@ -25,6 +25,7 @@ Public Class LoginTests
     <Test>
     Public Sub SavedSignInIsFilledInAtTheNextStart()
         SignIn(save:=True)
+        Assert.That(EMFAC2011_HD.My.Settings.passwordsave, Does.Not.Contain(Password))
         ' What closing the program and starting it again does with the settings.
         EMFAC2011_HD.My.Settings.Save()
         EMFAC2011_HD.My.Settings.Reload()
