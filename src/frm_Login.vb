@@ -31,7 +31,7 @@ Public Class frm_Login
         mysql_server = Txt_server_name.Text
         mysql_user = Txt_user_name.Text
         mysql_pwd = txt_password.Text
-        connstring = "server=" & mysql_server & ";user id=" & mysql_user & ";password=" & mysql_pwd & ";database= " & database_inputs & ""
+        connstring = New MySqlConnectionStringBuilder With {.Server = mysql_server, .UserID = mysql_user, .Password = mysql_pwd, .Database = database_inputs}.ConnectionString
 
         mySQLconn.ConnectionString = connstring
 
