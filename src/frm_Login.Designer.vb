@@ -56,7 +56,7 @@ Partial Class frm_Login
         Me.UsernameLabel.Location = New System.Drawing.Point(181, 72)
         Me.UsernameLabel.Name = "UsernameLabel"
         Me.UsernameLabel.Size = New System.Drawing.Size(220, 23)
-        Me.UsernameLabel.TabIndex = 0
+        Me.UsernameLabel.TabIndex = 1
         Me.UsernameLabel.Text = "&User name"
         Me.UsernameLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
