@@ -687,6 +687,7 @@ Public Class Frm_emfac_hd
                 End If
             Else
                 save2folder = False
+                Ckbox_save2folder.Checked = False
             End If
         Else
             save2folder = False
@@ -697,10 +698,12 @@ Public Class Frm_emfac_hd
     Private Sub CKbox_save2server_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CKbox_save2server.CheckedChanged
         Dim choice As String
         If CKbox_save2server.Checked = True Then
-            ' save2server changes only on Yes. Answering No leaves the earlier value.
+            ' save2server is set only on Yes. Answering No clears the box again.
             choice = MsgBox("Results of previous runs will be deleted." & vbCrLf & "Continue?", MsgBoxStyle.YesNo, "EMFAC2011 Heavy Duty")
             If choice = 6 Then
                 save2server = True
+            Else
+                CKbox_save2server.Checked = False
             End If
         Else
             save2server = False

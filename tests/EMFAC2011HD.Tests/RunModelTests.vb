@@ -94,6 +94,13 @@ Public Class RunModelTests
         main.CKBox_summer.Checked = True
         main.btn_run.PerformClick()
         Assert.That(Messages, [Is].EqualTo({"Please select region", "Please select calendar year", "Please select season", "Please select where to save outputs"}))
+        ' Answering No to either save prompt clears its box again.
+        Answer("Results of previous runs", "No")
+        main.CKbox_save2server.Checked = True
+        Answer("Outputs can only be saved", "No")
+        main.Ckbox_save2folder.Checked = True
+        main.btn_run.PerformClick()
+        Assert.That(Messages.Last(), [Is].EqualTo("Please select where to save outputs"))
         Assert.That(main.Tab_emfac_hd.Enabled And Not main.bw_running_er.IsBusy)
     End Sub
 End Class
