@@ -473,10 +473,12 @@ Public Class Frm_emfac_hd
         Dim Hs As String
         Dim stopTime As Date
 
-        ' On error only the message is shown. The progress form stays open and the tabs stay
-        ' locked.
+        ' On error the message is shown, and the progress form closes and the tabs unlock so that
+        ' another run can start.
         If e.Error IsNot Nothing Then
             MessageBox.Show(e.Error.Message)
+            frm_progress.Close()
+            Tab_emfac_hd.Enabled = True
         Else
             frm_progress.Close()
 
