@@ -886,8 +886,7 @@ Public Class Frm_emfac_hd
         ' The quoted column names are UNIONed in front of the rows to give the CSV a header line.
         ' INTO OUTFILE writes the file on the host of the MySQL server, not on this machine.
         sql = "SELECT " & querystringhead & " union select * FROM " & table & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
-        sql_db.MySQL_Docmd(sql)
-        MsgBox("Table exported.")
+        If sql_db.MySQL_Docmd(sql) Then MsgBox("Table exported.")
 
     End Sub
 #End Region
@@ -1131,7 +1130,7 @@ Public Class Frm_emfac_hd
                 Else
                     MsgBox("Plsease delete the file or chose a different folder.")
                     ' The completed handler reads this flag to skip the timing message, then
-                    ' clears it for the next export.
+                    ' clears it for the next export. A failed export below sets it too.
                     task_cancelled = True
                     Exit Sub
                 End If
@@ -1140,7 +1139,7 @@ Public Class Frm_emfac_hd
             ' the UNION fails.
             sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * FROM  " _
                 & database_outputs & "." & byspdtablename & " where gai = " & gai & " and Calyr = " & CY & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
-            sql_db.MySQL_Docmd(sql)
+            If Not sql_db.MySQL_Docmd(sql) Then task_cancelled = True
 
             outfile = "emfac_hd_output_gai_" & gai.ToString & "_cy_" & CY.ToString & "_summary.csv"
             outfile = args.path & "\" & outfile
@@ -1160,7 +1159,7 @@ Public Class Frm_emfac_hd
             End If
             sql = "SELECT 'Process', 'Area', 'GAI', 'CalYr', 'Season', 'Veh', 'Fuel', 'MdlYr', 'Speed_bin', 'Pop_CA', 'VMT', 'NOx', 'PM10', 'PM2_5', 'TOG', 'ROG', 'CO', 'CO2', 'SOx', 'Fuel_DSL' UNION SELECT * FROM  " _
                 & database_outputs & "." & summarytable_name & " where gai = " & gai & " and Calyr = " & CY & " INTO OUTFILE '" & outfile & "' FIELDS TERMINATED BY ',';"
-            sql_db.MySQL_Docmd(sql)
+            If Not sql_db.MySQL_Docmd(sql) Then task_cancelled = True
 
             ' CalyrCount is zero-based here. Example: with 4 years, the report after the second
             ' year is 1/4*100 = 25.
@@ -1170,7 +1169,7 @@ Public Class Frm_emfac_hd
         step_indv = 100
 
         worker.ReportProgress(step_indv)
-        MsgBox("Selected tables exported.")
+        If Not task_cancelled Then MsgBox("Selected tables exported.")
     End Sub
 
     Private Sub bw_export_output_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bw_export_output.ProgressChanged

@@ -50,8 +50,8 @@ Public Class procedure_gui
         Return myDataSet
     End Function
 
-    ' No Data Set
-    Sub MySQL_Docmd(ByVal query As String)
+    ' No Data Set. Answers True when the statement ran, False when it failed.
+    Function MySQL_Docmd(ByVal query As String) As Boolean
 
         Try
             ' Unlike the other methods, this one reuses an already open connection instead of
@@ -68,6 +68,7 @@ Public Class procedure_gui
                 ' Allows a statement up to 600 seconds before timing out.
                 myCommand.CommandTimeout = 600
                 myCommand.ExecuteNonQuery()
+                MySQL_Docmd = True
             Catch MyException As MySqlException
                 MsgBox("There was an error reading from the database: " & MyException.Message)
             End Try
@@ -81,7 +82,7 @@ Public Class procedure_gui
             End If
         End Try
 
-    End Sub
+    End Function
 
     ' Check component exists
     Function component_exist(ByVal sql As String) As Boolean

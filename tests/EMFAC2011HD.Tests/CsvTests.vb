@@ -79,6 +79,15 @@ Public Class CsvTests
                       Query("SELECT * FROM hd_outputs.emfac_hd_ei_output_by_spd_gai_1 WHERE CalYr = @p0", 2005))
         AssertMatches(ReadCsv(folder, "emfac_hd_output_gai_1_cy_2005_summary.csv"),
                       Query("SELECT * FROM hd_outputs.emfac_hd_ei_output_summary_gai_1 WHERE CalYr = @p0", 2005))
+        ' Again to the same folder: the server refuses to write over the files, and the export is
+        ' not reported as done.
+        Messages.Clear()
+        Answer("Do you want to export selected tables?", "Yes")
+        AnswerFolder(main.FBD_folder_save, folder)
+        main.Btn_save_output.PerformClick()
+        WaitFor(Function() Not main.bw_export_output.IsBusy)
+        Assert.That(Messages, Has.Some.StartsWith("There was an error"))
+        Assert.That(Messages, Has.No.Member("Selected tables exported."))
     End Sub
 
     <Test>
@@ -93,5 +102,10 @@ Public Class CsvTests
         Assert.That(Messages.Last(), [Is].EqualTo("Table exported."))
         Dim lines = ReadCsv(folder, "speed_bin.csv")
         Assert.That(lines, [Is].EqualTo({"Speed_Bin,Speed,Speed_bin_mp", "1,LOW,5", "2,LOW,15", "3,HIGH,55"}))
+        Messages.Clear()
+        Answer("Do you want to export selected table?", "Yes")
+        AnswerFolder(main.FBD_folder_save, folder)
+        main.Btn_export_full_table.PerformClick()
+        Assert.That(Messages.Last(), Does.StartWith("There was an error"))
     End Sub
 End Class
