@@ -165,7 +165,7 @@ Public Class procedure_ei
         Dim er_running_spd As String
         Dim append_file As String
 
-        Dim o2 As procedure_gui = New procedure_gui ' create a new insance of the gui procedure class
+        Dim sql_gui2 As procedure_gui = New procedure_gui ' create a new insance of the gui procedure class
         Dim RHD As Double
         Dim RHL As Double
         Dim RHQ As Double
@@ -176,49 +176,49 @@ Public Class procedure_ei
 
         ' dropping all temp tables
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates1_ODO;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates2_Deterioration;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates3_Reflash;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".vehicle_fleet_spd;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates4_fcf;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates4_fcf1;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates6_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates7_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".speed_cy_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates12_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates9_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates10_Humidity;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates11_Humidity_Factor;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_w;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_w2;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_Month;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_month_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".emission_rates_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running_by_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running_by_month;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running12;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running_by_spd;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' creating temp tables
         ' no need to extrapolate ODO (do you need to verify this ?)
@@ -226,10 +226,10 @@ Public Class procedure_ei
                 "SELECT " & year & " as CY, Fleet_deter, If((" & year & "-age)>=1965, " & year & "-age, 1965) as MY, Age, vehicle_class_er, ODO FROM accrual_rate_deter;"
         ' Model year is year minus age, floored at 1965, so all older vehicles share the 1965
         ' rates. Example: year 2010 and age 50 give 1960, stored as 1965.
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates1_ODO ADD INDEX `Vehicle_MY` (`vehicle_class_er` ASC, `MY` ASC); "
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' Rate = zero-mile level + ODO/10000 * deterioration rate. Example: HC_ZM 0.5, HC_DR 0.02,
         ' ODO 150000 give 0.5 + 15*0.02 = 0.8.
@@ -237,10 +237,10 @@ Public Class procedure_ei
                 "SELECT e.CY, e.MY, e.Age, e.Fleet_deter, b.vehicle_class, b.HC_ZM+e.ODO/10000*b.HC_DR AS HC_det, b.CO_ZM+e.ODO/10000*b.CO_DR AS CO_det, b.NOX_ZM+e.ODO/10000*b.NOX_DR AS NOX_det, " &
                 "b.PM_ZM+e.ODO/10000*b.PM_DR AS PM_det, b.CO2_ZM+e.ODO/10000*b.CO2_DR AS CO2_det FROM " & database_outputs & ".EmissionRates1_ODO e " &
                 "INNER JOIN base_emission_factor b ON (e.vehicle_class_er = b.vehicle_class) AND (e.MY = b.MY);"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates2_Deterioration ADD INDEX `Vehicle_CY_MY` (`vehicle_class` ASC, `CY` ASC, `MY` ASC); "
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' Combinations of class, calendar year and model year missing from reflash drop out here.
         sql = "Create Table " & database_outputs & ".EmissionRates3_Reflash ENGINE = MYISAM as " &
@@ -248,10 +248,10 @@ Public Class procedure_ei
                 "HC_det*HC_AF AS HC_reflash, CO_det*CO_AF AS CO_reflash, PM_det*PM_AF AS PM_reflash, " &
                 "NOx_det*NOx_AF AS NOx_reflash, CO2_det*CO2_AF AS CO2_reflash FROM " & database_outputs & ".EmissionRates2_Deterioration e " &
                 "INNER JOIN reflash f ON (e.vehicle_class = f.vehicle_class) AND (e.CY = f.Calendar_Year) AND (e.MY = f.Model_Year);"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates3_Reflash ADD INDEX `Vehicle_CY_MY` (`vehicle_class` ASC, `CY` ASC, `MY` ASC); "
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' Fuel correction is looked up through geographic_regions, so only the fcf area of region
         ' g applies. The model year column comes from fuel_correction_factor.
@@ -263,10 +263,10 @@ Public Class procedure_ei
                "INNER JOIN (fuel_correction_factor f INNER JOIN geographic_regions g ON f.Area = g.fcf_area) " &
                     "ON (e.vehicle_class = f.vehicle_class) AND (e.CY = f.Calendar_Year) AND (e.MY = f.Model_Year) " &
                "WHERE (((g.gai)= " & g & "));"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates4_fcf1 ADD INDEX `fleet_deter` (`Fleet_deter` ASC); "
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' Maps Fleet_deter back to inventory categories; a Fleet_deter shared by several
         ' categories yields one row per category.
@@ -274,7 +274,7 @@ Public Class procedure_ei
                 "SELECT f.*, v.Inventory_Category " &
                 "FROM " & database_outputs & ".EmissionRates4_fcf1 f " &
                 "INNER JOIN vehicle_fleet_category v ON f.Fleet_deter = v.fleet_deter;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         Dim RHA1 As Double
         Dim RHA2 As Double
@@ -295,11 +295,11 @@ Public Class procedure_ei
             "SELECT t.gai, t.Month, t.Hour, if(temperature >=40, Humidity*(" & RHA1 & " + " & RHA2 & "*temperature + " & RHA3 & "*power(temperature, 2) + " & RHA4 & "*power(temperature, 3)), humidity*0.36196) As Humidity1 " & _
             "FROM temperature t INNER JOIN humidity_relative h ON (t.gai = h.gai) AND (t.Month = h.Month) AND (t.Hour = h.Hour) " & _
             "WHERE t.gai = " & g & ";"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' The cap of 200 bounds RHUM_CF from below at 1 - 0.0026*125 = 0.675.
         sql = "UPDATE " & database_outputs & ".EmissionRates10_Humidity SET Humidity1 = 200 WHERE (((" & database_outputs & ".EmissionRates10_Humidity.Humidity1)>200));"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' With temp fixed at 75, both (temp-75) terms are zero, so RHUM_CF reduces to 1 +
         ' RHD*(Humidity1-75). Example: Humidity1 100 gives 1 - 0.0026*25 = 0.935, and Humidity1 50
@@ -309,7 +309,7 @@ Public Class procedure_ei
 
         sql = "Create Table " & database_outputs & ".EmissionRates11_Humidity_Factor ENGINE = MYISAM as " & _
             "SELECT gai, Month, Hour, ((1+(-0.0047)*( " & temp & "-75))*(1+" & RHD & "*(Humidity1-75)))/(1+" & RHD & "*( " & temp & "-75)) As RHUM_CF FROM " & database_outputs & ".EmissionRates10_Humidity;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' original query program: month and hr 
         sql = "Create Table " & database_outputs & ".EmissionRates_month_hr  ENGINE = MYISAM as " _
@@ -330,7 +330,7 @@ Public Class procedure_ei
                 "CO2_fcfed as CO2 " &
                "FROM " & database_outputs & ".EmissionRates4_fcf s " &
                "INNER JOIN " & database_outputs & ".EmissionRates11_Humidity_Factor h ON (s.gai = h.gai);"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates_month_hr ADD INDEX `Fleet_hr` (`Inventory_Category` ASC, `Hr` ASC) ;"
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates_month_hr ADD INDEX `month` (`Month` ASC) ;"
@@ -350,7 +350,7 @@ Public Class procedure_ei
                                 & " FROM " & database_outputs & ".EmissionRates_month_hr e" _
                                 & " where e.month<13" _
                                 & " GROUP BY e.CY, e.Inventory_Category, vehicle_class, e.gai, e.Model_Year, e.Age, e.Hr, Season;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' summer season
         sql = "Insert into " & er_running _
@@ -364,7 +364,7 @@ Public Class procedure_ei
                                 & " FROM " & database_outputs & ".EmissionRates_month_hr e" _
                                 & " where (e.Month=13)" _
                                 & " GROUP BY e.CY, e.Inventory_Category, vehicle_class, e.gai, e.Model_Year, e.Age, e.Hr, season;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' winter season
         sql = "Insert into " & er_running _
@@ -378,7 +378,7 @@ Public Class procedure_ei
                                 & " FROM " & database_outputs & ".EmissionRates_month_hr e" _
                                 & " where (e.Month=14)" _
                                 & " GROUP BY e.CY, e.Inventory_Category, vehicle_class, e.gai, e.Model_Year, e.Age, e.Hr, season;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' multiply by hourly temporal fractions
         sql = "Create Table " & database_outputs & ".er_running12  ENGINE = MYISAM as" _
@@ -394,10 +394,10 @@ Public Class procedure_ei
         ' Percentage is in percent, hence the /100, and summing over Hr gives the hour-weighted
         ' rate. Example: hours at 60 and 40 percent with rates 2 and 1 give (120+40)/100 = 1.6.
         ' Hours or categories absent from temporal_hr_d_truck drop out.
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".er_running12  ADD INDEX `veh_MY` (`Model_Year` ASC, `vehicle_class` ASC) ;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         ' Correction = spd2*s^2 - spd*s + CON at s = Speed_bin_mp. The linear term is subtracted,
         ' so the stored sign of *_spd matters. Example: spd2 0.001, spd 0.05, CON 2 at s 20 give
@@ -410,10 +410,10 @@ Public Class procedure_ei
                 "PM_spd2*power(Speed_bin_mp, 2)-PM_spd*Speed_bin_mp+PM_CON AS PM_speed_correction, " &
                 "CO2_spd2*power(Speed_bin_mp, 2)-CO2_spd*Speed_bin_mp+CO2_CON AS CO2_speed_correction " &
                 "FROM speed_correction INNER JOIN speed_bin ON speed_correction.SPEED=speed_bin.Speed;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".EmissionRates6_speed_correction ADD INDEX `Vehicle_MY` (`vehicle_class_er` ASC, Model_Year ASC); "
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
 
         er_running_by_spd = database_outputs & ".er_running_by_spd"
@@ -426,56 +426,56 @@ Public Class procedure_ei
                "PM*PM_speed_correction as PM, CO2*CO2_speed_correction as CO2 " &
                "FROM " & database_outputs & ".er_running12 e INNER JOIN " & database_outputs & ".EmissionRates6_speed_correction s " &
                "ON (e.Model_Year = s.Model_Year) AND (e.vehicle_class = s.vehicle_class_er);"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "ALTER TABLE " & database_outputs & ".er_running_by_spd ADD INDEX `ei_running` (`CY` ASC, `gai` ASC, `Inventory_Category` ASC, `Model_Year` ASC, `Age` ASC, `Speed_Bin` ASC) ;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
 
         ' er_running_by_spd is kept for running_ei_by_spd; the intermediates are removed.
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates1_ODO;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates2_Deterioration;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates3_Reflash;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".vehicle_fleet_spd;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates4_fcf;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates4_fcf1;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates6_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates7_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".speed_cy_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates12_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates9_speed_correction;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates10_Humidity;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates11_Humidity_Factor;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_w;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_w2;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_Month;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".EmissionRates_month_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".emission_rates_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running_by_hr;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running_by_month;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
         sql = "DROP Table IF EXISTS " & database_outputs & ".er_running12;"
-        o2.MySQL_Docmd(sql)
+        sql_gui2.MySQL_Docmd(sql)
 
     End Sub
     ''' <summary>
