@@ -758,8 +758,7 @@ Public Class procedure_ei
     ''' </summary>
     Sub idle_er(cy As Integer, gai As Integer)
         Dim sql_gui2 As procedure_gui = New procedure_gui
-        Dim idle_ef As String = ""
-        idle_ef = "idle_emission_factor"
+        Dim idle_ef As String = "idle_emission_factor"
 
         sql = "DROP TABLE IF EXISTS " & database_outputs & ".EmissionRatesHighIdle_winter;"
         sql_gui2.MySQL_Docmd(sql)
@@ -869,7 +868,6 @@ Public Class procedure_ei
         Dim ei_idle_aps As String
         Dim idle_er As String
         Dim idle_ef As String
-        Dim cy_temp As Integer
         Dim my_header As String
         Dim veh_subset_sql As String
         Dim veh_subset_tbl As String
@@ -893,8 +891,6 @@ Public Class procedure_ei
             sql = "Truncate table " & ei_idle & ";"
             sql_gui2.MySQL_Docmd(sql)
         End If
-
-        cy_temp = cy
 
         sql = "DROP Table IF EXISTS " & ei_idle_pop_er & ";"
         sql_gui2.MySQL_Docmd(sql)
@@ -1014,7 +1010,7 @@ Public Class procedure_ei
 
         ' Sleeper auxiliary power applies only from calendar year 2008; earlier years add nothing
         ' further to ei_idle.
-        If cy_temp >= 2008 Then
+        If cy >= 2008 Then
 
             sql = "ALTER TABLE " & ei_idle_pop_er & " ADD COLUMN `sleeper_pop` DOUBLE NULL  AFTER `cy_idle` ;"
             sql_gui2.MySQL_Docmd(sql)
@@ -1052,7 +1048,7 @@ Public Class procedure_ei
 
             ' The same 2 percent CO2 rule as the running and idle steps, limited to this calendar
             ' year.
-            sql = "UPDATE " & ei_idle_aps & "  SET CO2= CO2*1.02 where pm_control = 0.15 and cy = " & cy_temp & ";"
+            sql = "UPDATE " & ei_idle_aps & "  SET CO2= CO2*1.02 where pm_control = 0.15 and cy = " & cy & ";"
             sql_gui2.MySQL_Docmd(sql)
 
             ei_idle_aps = database_outputs & ".ei_idle_aps"

@@ -540,10 +540,9 @@ Public Class procedure_gui
     ' Function save result set to a csv file
     Sub ExportToCSV_bw(ByVal filename As String, ByVal DataGrid As DataGridView, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim progressnumber As Integer
-        Dim FILE_NAME As String = filename
         Dim colValue As String
         ' File number 1 is fixed, and Output mode replaces any existing file.
-        FileOpen(1, FILE_NAME, OpenMode.Output)
+        FileOpen(1, filename, OpenMode.Output)
         Try
             ' Loop through the rows of the DataGrid.
             Dim i As Integer
@@ -591,9 +590,8 @@ Public Class procedure_gui
     ''' at the end.
     ''' </summary>
     Sub export2csv(ByVal filename As String, ByVal DataGrid As DataGridView)
-        Dim FILE_NAME As String = filename
         Dim colValue As String
-        FileOpen(1, FILE_NAME, OpenMode.Output)
+        FileOpen(1, filename, OpenMode.Output)
         Try
             ' Loop through the rows of the DataGrid.
             Dim i As Integer
