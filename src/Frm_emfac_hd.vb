@@ -20,7 +20,7 @@ Public Class Frm_emfac_hd
         Copyright.Text = My.Application.Info.Copyright
 
         Me.MdiParent = Frm_parent
-        Me.Text = "EMFAC2011-HD on Server: " & mysql_server & ""
+        Me.Text = "EMFAC2011-HD on Server: " & mysql_server
 
         Txt_folder_save.Text = My.Settings.foldersave
         savepath = My.Settings.foldersave
@@ -44,15 +44,15 @@ Public Class Frm_emfac_hd
         CKbox_save2server.Checked = False
 
         'comboBox setting for Calendar Year
-        Dim test As Integer
-        Dim test1 As Integer
-        test = 1990
-        test1 = 2035
+        Dim list_cy As Integer
+        Dim last_cy As Integer
+        list_cy = 1990
+        last_cy = 2035
         With LBox_CY
-            Do While test <= test1
+            Do While list_cy <= last_cy
 
-                .Items.Add("" & test & "")
-                test += 1
+                .Items.Add(CStr(list_cy))
+                list_cy += 1
             Loop
         End With
         LBox_CY.SelectionMode = SelectionMode.MultiExtended
@@ -77,20 +77,20 @@ Public Class Frm_emfac_hd
         ' the list is filled.
         dataviewer_open = False
 
-        Dim tevet_list As DataTable
+        Dim table_list As DataTable
         'query for table name that does not have "output" in its name.
         sql = "SELECT * FROM `input_table_list` where table_name not like '%output%';"
-        tevet_list = sql_db.function_sql(sql).Tables(0)
+        table_list = sql_db.function_sql(sql).Tables(0)
 
         'begin loop and add combobox what match
         CB_table_list.Items.Add("")
         tableindex = 0
-        tablecount = tevet_list.Rows.Count 'Find out how many rows in the datatable result
+        tablecount = table_list.Rows.Count 'Find out how many rows in the datatable result
         With CB_table_list
             Do While tableindex < tablecount
                 ' Column index 1 of input_table_list holds the table name.
-                filename = tevet_list.Rows(tableindex).Item(1).ToString
-                CB_table_list.Items.Add("" & filename & "")
+                filename = table_list.Rows(tableindex).Item(1).ToString
+                CB_table_list.Items.Add(filename)
                 tableindex = tableindex + 1
             Loop
         End With
@@ -184,8 +184,7 @@ Public Class Frm_emfac_hd
 
         startTime = DateAndTime.Now
 
-        ' 6 is the Yes result of MsgBox.
-        If choice = 6 Then
+        If choice = MsgBoxResult.Yes Then
             gai_index = 0
             For Each index In LBox_gai.SelectedItems
                 gaiindex = index.Row.Item(0).ToString
@@ -220,7 +219,7 @@ Public Class Frm_emfac_hd
                             ' and unlocks the tabs again.
                             If My.Computer.FileSystem.FileExists(filename) Then
                                 choice = MsgBox("Output file already exists. Do you want to overwrite?", MsgBoxStyle.YesNo)
-                                If choice = 6 Then
+                                If choice = MsgBoxResult.Yes Then
                                     If My.Computer.FileSystem.FileExists(filename) Then
                                         My.Computer.FileSystem.DeleteFile(filename, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                                     End If
@@ -237,7 +236,7 @@ Public Class Frm_emfac_hd
                         filename = Replace(filename, "\", "\\")
                         If My.Computer.FileSystem.FileExists(filename) Then
                             choice = MsgBox("Output file already exists. Do you want to overwrite?", MsgBoxStyle.YesNo)
-                            If choice = 6 Then
+                            If choice = MsgBoxResult.Yes Then
                                 If My.Computer.FileSystem.FileExists(filename) Then
                                     My.Computer.FileSystem.DeleteFile(filename, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                                 End If
@@ -673,7 +672,7 @@ Public Class Frm_emfac_hd
             ' Files are written by the MySQL server through INTO OUTFILE, so the folder must be on
             ' the server's host.
             choice = MsgBox("Outputs can only be saved to local folder when model runs on local MySQL server" & vbCrLf & "Continue?", MsgBoxStyle.YesNo, "EMFAC2011 Heavy Duty")
-            If choice = 6 Then
+            If choice = MsgBoxResult.Yes Then
                 save2folder = True
                 If My.Settings.foldersave <> "" Then
                     FBD_folder_save.SelectedPath = My.Settings.foldersave
@@ -702,7 +701,7 @@ Public Class Frm_emfac_hd
         If CKbox_save2server.Checked = True Then
             ' save2server is set only on Yes. Answering No clears the box again.
             choice = MsgBox("Results of previous runs will be deleted." & vbCrLf & "Continue?", MsgBoxStyle.YesNo, "EMFAC2011 Heavy Duty")
-            If choice = 6 Then
+            If choice = MsgBoxResult.Yes Then
                 save2server = True
             Else
                 CKbox_save2server.Checked = False
@@ -823,7 +822,7 @@ Public Class Frm_emfac_hd
 
         msgvar = MsgBox("Do you want to export selected table?", MsgBoxStyle.YesNo, "EMFAC2011 Heavy Duty")
 
-        If msgvar = 6 Then
+        If msgvar = MsgBoxResult.Yes Then
 
             If My.Settings.foldersave_input <> "" Then
                 FBD_folder_save.SelectedPath = My.Settings.foldersave_input
@@ -862,7 +861,7 @@ Public Class Frm_emfac_hd
 
             msgvar = MsgBox("File already exists. Do you want to overwrite?", MsgBoxStyle.YesNo)
 
-            If msgvar = 6 Then
+            If msgvar = MsgBoxResult.Yes Then
                 If My.Computer.FileSystem.FileExists(outfile) Then
                     My.Computer.FileSystem.DeleteFile(outfile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                 End If
@@ -1035,7 +1034,7 @@ Public Class Frm_emfac_hd
 
         startTime = DateAndTime.Now
 
-        If choice = 6 Then
+        If choice = MsgBoxResult.Yes Then
 
             If My.Settings.foldersave <> "" Then
                 FBD_folder_save.SelectedPath = My.Settings.foldersave
@@ -1050,7 +1049,6 @@ Public Class Frm_emfac_hd
                     MsgBox("Plsease select a valid path.")
                 End If
 
-                CalyrCount = 0
                 CalyrCount = 0
                 'list of selected Calendar year
                 For Each index In LBox_CY_output.SelectedItems
@@ -1122,7 +1120,7 @@ Public Class Frm_emfac_hd
             outfile = Replace(outfile, "\", "\\")
             If My.Computer.FileSystem.FileExists(outfile) Then
                 choice = MsgBox("File already exists. Do you want to overwrite?", MsgBoxStyle.YesNo)
-                If choice = 6 Then
+                If choice = MsgBoxResult.Yes Then
                     If My.Computer.FileSystem.FileExists(outfile) Then
 
                         My.Computer.FileSystem.DeleteFile(outfile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
@@ -1146,7 +1144,7 @@ Public Class Frm_emfac_hd
             outfile = Replace(outfile, "\", "\\")
             If My.Computer.FileSystem.FileExists(outfile) Then
                 choice = MsgBox("File already exists. Do you want to overwrite?", MsgBoxStyle.YesNo)
-                If choice = 6 Then
+                If choice = MsgBoxResult.Yes Then
                     If My.Computer.FileSystem.FileExists(outfile) Then
 
                         My.Computer.FileSystem.DeleteFile(outfile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
