@@ -253,12 +253,10 @@ Public Class Frm_emfac_hd
 
             'Run EI calculations
             args = New bw_Args_running_er
-            gai_index = 0
             For gai_index = 0 To CY_count - 1
                 args.CYs(gai_index) = CYs1(gai_index)
             Next
 
-            gai_index = 0
             For gai_index = 0 To gai_count - 1
                 args.gais(gai_index) = gais1(gai_index)
             Next

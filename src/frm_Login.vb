@@ -25,12 +25,9 @@ Public Class frm_Login
         End If
 
         mySQLconn = New MySqlConnection
-        mysql_server = ""
-        Dim mysql_user As String = ""
-        Dim mysql_pwd As String = ""
         mysql_server = Txt_server_name.Text
-        mysql_user = Txt_user_name.Text
-        mysql_pwd = txt_password.Text
+        Dim mysql_user As String = Txt_user_name.Text
+        Dim mysql_pwd As String = txt_password.Text
         connstring = New MySqlConnectionStringBuilder With {.Server = mysql_server, .UserID = mysql_user, .Password = mysql_pwd, .Database = database_inputs}.ConnectionString
 
         mySQLconn.ConnectionString = connstring
