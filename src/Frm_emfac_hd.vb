@@ -891,7 +891,7 @@ Public Class Frm_emfac_hd
 #Region "Setting -- Save to desh folder"
     ' The lists are filled when the tab is shown. Under Mono, Enter also fires whenever a control
     ' in the tab takes the focus, which emptied the lists while a user chose from them.
-    Private Sub Tab_output_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab_output.VisibleChanged
+    Private Sub Tab_output_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tab_output.VisibleChanged
         Dim r_gai As DataTable = New DataTable()
         Dim gaiindex As Integer
         'disable gai select routien

@@ -394,13 +394,13 @@ Public Class procedure_gui
         Return myDataSet
     End Function
 
-    ' Based on slected value, populate text box
-    Function Txtbox_Source(ByVal table As String, ByVal column As String, ByVal slected As String) As DataSet
+    ' Based on selected value, populate text box
+    Function Txtbox_Source(ByVal table As String, ByVal column As String, ByVal selected As String) As DataSet
         Dim myDataSet As New DataSet
         Dim sql As String
         ' Identifiers cannot be passed as parameters, so the table and column are quoted into the
-        ' text. The compared value goes through @slected.
-        sql = "SELECT * from " & QuoteIdentifier(table) & " where " & QuoteIdentifier(column) & " = @slected;"
+        ' text. The compared value goes through @selected.
+        sql = "SELECT * from " & QuoteIdentifier(table) & " where " & QuoteIdentifier(column) & " = @selected;"
 
         Try
 
@@ -409,7 +409,7 @@ Public Class procedure_gui
                 myCommand.Connection = Globals.mySQLconn
                 myCommand.CommandText = sql
                 myCommand.Parameters.Clear()
-                myCommand.Parameters.AddWithValue("@slected", slected)
+                myCommand.Parameters.AddWithValue("@selected", selected)
                 myAdapter.SelectCommand = myCommand
                 myDataSet = New DataSet
                 myAdapter.Fill(myDataSet, column)
